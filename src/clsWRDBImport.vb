@@ -252,6 +252,7 @@ Partial Public Class clsWRDBImport
         Dim _Month As Short 'month field if appropriate
         Dim _Day As Short   'day field if appropriate
         Dim _Hour As Short  'hour field if appropriate
+        Dim Station As String ' Station of a column named after a station, else ""
     End Structure
 
     Public Enum enumDelimiters
@@ -334,8 +335,8 @@ Partial Public Class clsWRDBImport
     Private mvar_Agency As String
     Private mvar_PCodes As New Dictionary(Of String, String)
 
-    Private cnImport As New OleDb.OleDbConnection
-    Private cmdImport As New OleDb.OleDbCommand
+    Private cnImport As OleDb.OleDbConnection
+    Private cmdImport As OleDb.OleDbCommand
 
     Private mvarImportFilename As String
     Private mvarDataTable As String
@@ -1373,6 +1374,7 @@ Partial Public Class clsWRDBImport
             PrintText(IIf(mvarImportFilename.Contains("Clipboard.txt"), "<CLIPBOARD>", mvarImportFilename))
             PrintText("")
             mvarNumRecordsImported = 0
+            LastRecordDate = Nothing
             StartTime = Timer
             mvarDataSource.Rewind()
 
@@ -1981,7 +1983,6 @@ Partial Public Class clsWRDBImport
     ''' </summary>
     Private Function MapColumnsToFields(Optional ByRef PromptForJulian As Boolean = True) As Boolean
         'Return False if the user cancels the mapping.
-        Static JulianYear As Short
         ' Indexed by data-table field number (1 Station_ID, 2 Date_Time, 3 PCode, 11 RCode, 12
         ' Result), despite the name.
         Dim DateTimeFound(15) As Boolean

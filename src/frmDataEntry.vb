@@ -94,7 +94,7 @@ Friend Class frmDataEntry
 
                 ' Every column starts as "Ignore", with no CCode or filter and a multiplier of 1.
                 For ColNum = 0 To .NumCols - 1
-                    .Item(ColNum) = "Ignore"
+                    .Columns(ColNum) = "Ignore"
                     .CCodes(ColNum) = ""
                     .Multipliers(ColNum) = 1
                     .ConversionGroups(ColNum) = "(None)"
@@ -138,7 +138,7 @@ Friend Class frmDataEntry
                     For ColNum = 0 To .NumCols - 1
                         'UPGRADE_WARNING: Couldn't resolve default property of object GetKey(). Click for more: 'ms-help://MS.VSCC.3082/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                         .CCodes(ColNum) = GetKey(iniHeader, "CCodes", ColNum + 1, "")
-                        .Item(ColNum) = GetKey(iniHeader, "Columns", ColNum + 1, "")
+                        .Columns(ColNum) = GetKey(iniHeader, "Columns", ColNum + 1, "")
                         .Multipliers(ColNum) = GetKey(iniHeader, "Multipliers", ColNum + 1, 1)
                         .ConversionGroups(ColNum) = GetKey(iniHeader, "ConversionGroups", ColNum + 1, "(None)")
                         .Filters(ColNum) = GetKey(iniHeader, "Filters", ColNum + 1, "")
@@ -504,7 +504,7 @@ Friend Class frmDataEntry
 
             ' The header text of every grid column is stored, including "Date_Time" in column 0.
             For colnum = 0 To dgvData.ColumnCount - 1
-                .Item(colnum) = dgvData.Columns(colnum).HeaderText
+                .Columns(colnum) = dgvData.Columns(colnum).HeaderText
             Next colnum
 
         End With
@@ -691,7 +691,7 @@ Friend Class frmDataEntry
                 ' Column 0 always keeps "Date_Time"; only columns from 1 on take their names from
                 ' WRDBImport.
                 For colnum As Integer = 1 To .ColumnCount - 1
-                    .Columns(colnum).HeaderText = WRDBImport.Item(colnum)
+                    .Columns(colnum).HeaderText = WRDBImport.Columns(colnum)
                 Next
             End With
 
@@ -743,7 +743,7 @@ Friend Class frmDataEntry
             iniHeader.SetKeyText("General", "AutoIncrement", .AutoIncrement, "")
             For ColNum = 0 To .NumCols - 1
                 iniHeader.SetKeyText("CCodes", ColNum + 1, .CCodes(ColNum), "")
-                iniHeader.SetKeyText("Columns", ColNum + 1, .Item(ColNum), "")
+                iniHeader.SetKeyText("Columns", ColNum + 1, .Columns(ColNum), "")
                 iniHeader.SetKeyText("Multipliers", ColNum + 1, .Multipliers(ColNum), "")
                 iniHeader.SetKeyText("ConversionGroups", ColNum + 1, .ConversionGroups(ColNum), "")
                 iniHeader.SetKeyText("Filters", ColNum + 1, .Filters(ColNum), "")

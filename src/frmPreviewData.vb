@@ -116,7 +116,7 @@ Friend Class frmPreviewData
                 If HeaderFile <> "" Then
                     IniFile = New IniFile.clsIniFile(HeaderFile, True)
                     imp.UseHeadings = GetKey(IniFile, "General", "UseHeadings", True)
-                    imp.DataFormat = GetKey(IniFile, "General", "Format", enumFormat.STORET)
+                    imp.DataFormat = GetKey(IniFile, "General", "Format", enumFormat.Tabular)
                 End If
             End If
             ' Reset in Finally, so an early Exit Function or Return cannot leave change handling
@@ -126,7 +126,7 @@ Friend Class frmPreviewData
             imp.Increment = 1
             imp.IncrementType = 0
             Select Case imp.DataFormat
-                Case enumFormat.STORET
+                Case enumFormat.Tabular
                     imp.WRDBDataSource.Rewind()
                     '* Header
                     If (Not imp.WRDBDataSource.Read()) Or imp.WRDBDataSource.NumItems < 2 Then
@@ -158,7 +158,7 @@ Friend Class frmPreviewData
                         For j% = 0 To imp.NumCols - 1
                             Select Case i%
                                 Case 0
-                                    imp.Data(j%) = Proper(imp.WRDBDataSource.Items(j%))
+                                    imp.Columns(j%) = Proper(imp.WRDBDataSource.Items(j%))
                                 Case 1
                                     imp.CCodes(j%) = imp.WRDBDataSource.Items(j%).ToUpper
                                 Case 2
@@ -173,7 +173,7 @@ Friend Class frmPreviewData
                         Me.dgvDefaults(0, 1).Value = imp.StationID
                     End If
 
-                Case enumFormat.USEPAFLAT
+                Case enumFormat.HourDay
                     imp.WRDBDataSource.Rewind()
                     ' This format always yields 32 columns: column 0 is "Time" and the label line
                     ' supplies the "Day n" columns that follow.
@@ -207,14 +207,14 @@ Friend Class frmPreviewData
                         ReadHeader = False
                         Exit Function
                     End If
-                    imp.Data(0) = "Time"
+                    imp.Columns(0) = "Time"
                     imp.CCodes(0) = ""
                     imp.Multipliers(0) = ""
                     imp.ConversionGroups(0) = "(None)"
                     imp.Filters(0) = ""
 
                     For j% = 1 To imp.WRDBDataSource.NumItems - 1
-                        imp.Data(j%) = "Day " & imp.WRDBDataSource.Items(j%)
+                        imp.Columns(j%) = "Day " & imp.WRDBDataSource.Items(j%)
                         imp.CCodes(j%) = ""
                         imp.Multipliers(j%) = 1
                         imp.ConversionGroups(j%) = "(None)"
@@ -223,7 +223,7 @@ Friend Class frmPreviewData
                     dgvhDefaults.SetCellFormatList(0, 1, WRDBImport.ValidValueList(enumTables.tStationTable), imp.StationID, False)
                     dgvhDefaults.SetCellFormatList(0, 2, WRDBImport.ValidValueList(enumTables.tPCodeTable), imp.PCode, False)
                     dgvhDefaults.SetCellFormatList(0, 3, WRDBImport.ValidValueList(enumTables.tCCodeTable), imp.CCode, False)
-                Case enumFormat.DateInRows
+                Case enumFormat.DateHour
                     imp.WRDBDataSource.Rewind()
                     '* Header
                     If (Not imp.WRDBDataSource.Read()) Or imp.WRDBDataSource.NumItems < 2 Then
@@ -249,7 +249,7 @@ Friend Class frmPreviewData
                     End If
                     imp.NumCols = imp.WRDBDataSource.NumItems + 1
                     For j% = 0 To imp.NumCols - 1
-                        imp.Data(j%) = "Hour " & imp.WRDBDataSource.Items(j%)
+                        imp.Columns(j%) = If(j% = 0, "Date", "Hour " & imp.WRDBDataSource.Items(j% - 1))
                         imp.CCodes(j%) = ""
                         imp.Multipliers(j%) = 1
                         imp.ConversionGroups(j%) = "(None)"
@@ -262,7 +262,7 @@ Friend Class frmPreviewData
                 ' Label-line entries that are month names or numbers 1 to 12 are normalized to
                 ' three-letter names. Example: "3" becomes "Mar". Other entries keep their text
                 ' and do not get their CCode, multiplier, group or filter reset.
-                Case enumFormat.wqx
+                Case enumFormat.DayMonth
                     imp.WRDBDataSource.Rewind()
                     '* Header
                     If (Not imp.WRDBDataSource.Read()) Or imp.WRDBDataSource.NumItems < 2 Then
@@ -289,12 +289,12 @@ Friend Class frmPreviewData
                     End If
                     imp.NumCols = imp.WRDBDataSource.NumItems
                     For j% = 0 To imp.NumCols - 1
-                        imp.Data(j%) = imp.WRDBDataSource.Items(j%)
+                        imp.Columns(j%) = imp.WRDBDataSource.Items(j%)
                         ' A 0 from ListItem falls back to the numeric value of the label.
-                        month = ListItem(imp.Data(j%), imp.MonthList)
-                        If month = 0 Then month = Val(imp.Data(j%))
+                        month = ListItem(imp.Columns(j%), imp.MonthList)
+                        If month = 0 Then month = Val(imp.Columns(j%))
                         If month >= 1 And month <= 12 Then
-                            imp.Data(j%) = Choose(month, "Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec")
+                            imp.Columns(j%) = Choose(month, "Jan", "Feb", "Mar", "Apr", "May", "Jun", "Jul", "Aug", "Sep", "Oct", "Nov", "Dec")
                             imp.CCodes(j%) = ""
                             imp.Multipliers(j%) = 1
                             imp.ConversionGroups(j%) = "(None)"
@@ -380,25 +380,25 @@ Friend Class frmPreviewData
                     For i = 0 To imp.NumCols - 1
                         Select Case strHeader(i)
                             Case "site_no"
-                                imp.Data(i) = "Station_ID"
+                                imp.Columns(i) = "Station_ID"
                             Case "agency_cd"
-                                imp.Data(i) = "Agency"
+                                imp.Columns(i) = "Agency"
                             Case "measurement_dt", "datetime"
-                                imp.Data(i) = "Date_Time"
+                                imp.Columns(i) = "Date_Time"
                             Case "sample_dt"
-                                imp.Data(i) = "Date"
+                                imp.Columns(i) = "Date"
                             Case "sample_tm"
-                                imp.Data(i) = "Time"
+                                imp.Columns(i) = "Time"
                             Case "date_time"
-                                imp.Data(i) = "Date_Time_Comb"  ' this is neither part of a columnwise format, nor a WRDB field
+                                imp.Columns(i) = "Date_Time_Comb"  ' this is neither part of a columnwise format, nor a WRDB field
                             Case "parm_cd"
-                                imp.Data(i) = "PCode"
+                                imp.Columns(i) = "PCode"
                             Case "remark_cd"
-                                imp.Data(i) = "RCode"
+                                imp.Columns(i) = "RCode"
                             Case "result_va", "value" ' HydroClimate
-                                imp.Data(i) = "Result"
+                                imp.Columns(i) = "Result"
                             Case "discharge_1" ' instantaneous discharge (from HydroClimate Flow)
-                                imp.Data(i) = "Result"
+                                imp.Columns(i) = "Result"
                                 ' set PCode if flow, but ask if necessary
                                 imp.PCode = SelectedPCode
 
@@ -412,7 +412,7 @@ Friend Class frmPreviewData
                             Case Else
                                 ' "Like" matches any column name ending in this suffix.
                                 If strHeader(i) Like "*_00060_00003" Then   ' could be instantaneous discharge, but no value label
-                                    imp.Data(i) = "Result"
+                                    imp.Columns(i) = "Result"
                                     'set PCode if flow, but ask if necessary
                                     imp.PCode = SelectedPCode
 
@@ -426,7 +426,7 @@ Friend Class frmPreviewData
 
                                     ' could also be gage height (172198)
                                 Else
-                                    imp.Data(i) = "Ignore"
+                                    imp.Columns(i) = "Ignore"
                                 End If
                         End Select
                         imp.CCodes(i) = ""
@@ -451,9 +451,9 @@ Friend Class frmPreviewData
                     imp.Multiplier = 1
                     For j% = 0 To imp.NumCols - 1
                         If (ItemIn(imp.WRDBDataSource.FieldNames(j%).ToUpper, Me.TreeList.ToUpper.Split(";"))) Then
-                            imp.Data(j%) = Proper(imp.WRDBDataSource.FieldNames(j%))
+                            imp.Columns(j%) = Proper(imp.WRDBDataSource.FieldNames(j%))
                         Else
-                            imp.Data(j%) = "Ignore"
+                            imp.Columns(j%) = "Ignore"
                         End If
                         imp.CCodes(j%) = ""
                         imp.Multipliers(j%) = 1
@@ -490,7 +490,7 @@ Friend Class frmPreviewData
                 ' them the same way.
                 For j1% = 0 To imp.NumCols - 1
                     imp.CCodes(j1%) = GetKey(IniFile, "CCodes", j1% + 1, "")
-                    imp.Data(j1%) = GetKey(IniFile, "Columns", j1% + 1, "")
+                    imp.Columns(j1%) = GetKey(IniFile, "Columns", j1% + 1, "")
                     imp.Multipliers(j1%) = GetKey(IniFile, "Multipliers", j1% + 1, 1)
                     imp.ConversionGroups(j1%) = GetKey(IniFile, "ConversionGroups", j1% + 1, "(None)")
                     imp.Filters(j1%) = GetKey(IniFile, "Filters", j1% + 1, "")
@@ -771,7 +771,7 @@ Friend Class frmPreviewData
         imp.StationGroup = dgvDefaults.Item(0, 12).Value
         imp.PCodeGroup = dgvDefaults.Item(0, 13).Value
         For j16% = 0 To dgvHeader.ColumnCount - 1
-            imp.Data(j16%) = dgvHeader.Item(j16%, 0).Value
+            imp.Columns(j16%) = dgvHeader.Item(j16%, 0).Value
             ' Empty mapping cells become "", "1", "(None)" and "" respectively.
             imp.CCodes(j16%) = IIf(dgvHeader.Item(j16%, 1).Value Is Nothing, "", dgvHeader.Item(j16%, 1).Value)
             imp.Multipliers(j16%) = IIf(dgvHeader.Item(j16%, 2).Value Is Nothing, "1", dgvHeader.Item(j16%, 2).Value)
@@ -1100,7 +1100,7 @@ Friend Class frmPreviewData
 
                     ' Choose picks the value for row i. A CCode not found in the CCode table is
                     ' shown blank.
-                    Me.dgvHeader(j%, i%).Value = Choose(i% + 1, .Data(j%), IIf(.FieldListContains(enumTables.tCCodeTable, .CCodes(j%)), .CCodes(j%), ""), .Multipliers(j%), .ConversionGroups(j%), .Filters(j%))
+                    Me.dgvHeader(j%, i%).Value = Choose(i% + 1, .Columns(j%), IIf(.FieldListContains(enumTables.tCCodeTable, .CCodes(j%)), .CCodes(j%), ""), .Multipliers(j%), .ConversionGroups(j%), .Filters(j%))
                     dgvHeader.Columns(j%).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                 Next j%
             Next i%
@@ -1150,7 +1150,7 @@ Friend Class frmPreviewData
 
                 ' The key names here must match the ones ReadHeader looks up.
                 IniFile.SetKeyText("CCodes", (j% + 1), .CCodes(j%))
-                IniFile.SetKeyText("Columns", (j% + 1), .Data(j%))
+                IniFile.SetKeyText("Columns", (j% + 1), .Columns(j%))
                 IniFile.SetKeyText("Multipliers", (j% + 1), .Multipliers(j%))
                 IniFile.SetKeyText("ConversionGroups", (j% + 1), .ConversionGroups(j%))
                 IniFile.SetKeyText("Filters", (j% + 1), .Filters(j%))
