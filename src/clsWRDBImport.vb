@@ -1302,8 +1302,9 @@ Partial Public Class clsWRDBImport
             Dim frmPreview As New frmPreviewData(Me)
 
             If mvarSkipPreview Then
+                ' Later files of several take the settings that the first file's preview saved.
+                If strImportFiles.Length > 1 Then frmPreview.HeaderFile = AppDataPath() & "\LastHeader.hdr"
                 mvarProceedWithImport = frmPreview.ReadHeader(mvarSkipPreview)
-                If strImportFiles.Length > 1 Then frmPreview.btnLoadLast.PerformClick()
             Else
                 frmPreview.BringToFront()
                 mvarProceedWithImport = (frmPreview.ShowDialog = DialogResult.OK)
@@ -1474,7 +1475,7 @@ Partial Public Class clsWRDBImport
 
                 MapTime = Timer
                 'Field list check
-                If Not MapColumnsToFields(False) Then
+                If Not MapColumnsToFields(True) Then
                     mvarDataSource.Close()
                     Exit Sub
                 End If

@@ -13,7 +13,7 @@ Friend Class frmPreviewData
     ''' Expressed in terms of the full path
     ''' </summary>
     ''' <remarks></remarks>
-    Private HeaderFile As String
+    Friend HeaderFile As String
     Private WithEvents dgvhData As WRDB.Controls.DGVEditor
     Private WithEvents dgvhDefaults As WRDB.Controls.DGVEditor
     Private WithEvents dgvhHeader As WRDB.Controls.DGVEditor
@@ -108,6 +108,7 @@ Friend Class frmPreviewData
             ' Every parse starts at the first line of the source, so repeated calls see the same
             ' header lines.
             imp.WRDBDataSource.Rewind()
+            If HeaderFile <> "" Then IniFile = New IniFile.clsIniFile(HeaderFile, True)
 
             If Not SkipPreview Then
                 GetHeaderFromForm()

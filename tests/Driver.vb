@@ -79,6 +79,17 @@ Friend Module Driver
         Return Form.GetType.Assembly IsNot GetType(clsWRDBImport).Assembly And Form.GetType.Namespace <> "WRDB"
     End Function
 
+    ''' <summary>
+    ''' Types Text into an input box and presses OK.
+    ''' </summary>
+    Friend Function TypeIn(ByVal Text As String) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If Not IsMessage(f) OrElse FindControls(Of TextBox)(f).Count = 0 Then Return False
+                   FindControls(Of TextBox)(f)(0).Text = Text
+                   Return Click(f, "OK")
+               End Function
+    End Function
+
     Friend Function Answer(ByVal Text As String) As Func(Of Form, Boolean)
         Return Function(f) IsMessage(f) AndAlso Click(f, Text)
     End Function
