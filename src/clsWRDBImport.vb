@@ -1710,6 +1710,8 @@ Partial Public Class clsWRDBImport
             '\\ and "TNTC" with ">"
             Result = ParseNumber(TempResult)
             RCode = ""
+            ' A plain number can be bogus too.
+            If Result = -999999 Or Result = -9999 Or Result = 99999 Then NumStoretIgnored += 1 : Return False
             ' Reached only when the trimmed text is not a plain number. With RCodeConvGroup
             ' "(None)", "<0.5" gives RCode "<" and Result 0.5, and "ND0.2" becomes "<0.2" and is
             ' read the same way.

@@ -106,21 +106,33 @@ Friend Module Driver
     End Function
 
     ''' <summary>
-    ''' Continue on the progress window once the import is done.
+    ''' Continue on the progress window once the import is done, after handing its text to Seen.
     ''' </summary>
-    Friend Function Progress() As Func(Of Form, Boolean)
-        Return Function(f) TypeOf f Is frmProgress AndAlso CType(f, frmProgress).btnCancel.Enabled AndAlso Click(f, "Continue")
+    Friend Function Progress(Optional ByVal Seen As Action(Of String) = Nothing) As Func(Of Form, Boolean)
+        Return Function(f)
+                   If Not TypeOf f Is frmProgress OrElse Not CType(f, frmProgress).btnCancel.Enabled Then Return False
+                   If Seen IsNot Nothing Then Seen(CType(f, frmProgress).TextBox.Text)
+                   Return Click(f, "Continue")
+               End Function
+    End Function
+
+    Friend Function NewProject() As clsProject
+        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WRDBTest", Guid.NewGuid.ToString("N"))
+        IO.Directory.CreateDirectory(Dir)
+        Return New clsProject(IO.Path.Combine(Dir, "Project.sqlite"))
     End Function
 
     ''' <summary>
     ''' A module made as the host program makes it, on a new project database, with the given valid
-    ''' lists ("Stations", "ST1;ST2" and so on) and its staging files in a folder of the test's own.
+    ''' lists ("Station", "ST1;ST2" and so on) and its staging files in a folder of the test's own.
     ''' </summary>
     Friend Function NewImport(ByVal ParamArray Lists() As String) As clsWRDBImport
-        Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WRDBTest", Guid.NewGuid.ToString("N"))
-        IO.Directory.CreateDirectory(Dir)
-        Dim imp As New clsWRDBImport(New PrintDocument, New clsProject(IO.Path.Combine(Dir, "Project.sqlite")))
-        imp.PrivateDir = Dir
+        Return NewImport(NewProject, Lists)
+    End Function
+
+    Friend Function NewImport(ByVal Project As clsProject, ByVal ParamArray Lists() As String) As clsWRDBImport
+        Dim imp As New clsWRDBImport(New PrintDocument, Project)
+        imp.PrivateDir = IO.Path.Combine(IO.Path.GetTempPath(), "WRDBTest", Guid.NewGuid.ToString("N"))
         For i As Integer = 0 To Lists.Length - 2 Step 2
             imp.SetValidList([Enum].Parse(GetType(clsWRDBImport.enumTables), "t" & Lists(i) & "Table"), Lists(i + 1))
         Next
