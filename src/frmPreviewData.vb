@@ -487,6 +487,8 @@ Friend Class frmPreviewData
                 imp.ValidateSupport = GetKey(IniFile, "General", "ValidateSupport", True)
                 imp.RCodeConvGroup = GetKey(IniFile, "General", "ConvertRCodes", False)
                 imp.CultureName = GetKey(IniFile, "General", "CultureName", "(Current")
+                imp.LEW_Pct = GetKey(IniFile, "General", "LEW_Pct", "")
+                imp.Depth_M = GetKey(IniFile, "General", "Depth_M", "")
                 ' Column keys are one-based: column 0 is stored under key "1". SaveHeader writes
                 ' them the same way.
                 For j1% = 0 To imp.NumCols - 1
@@ -1147,6 +1149,8 @@ Friend Class frmPreviewData
             IniFile.SetKeyText("General", "Agency", .DataAgency)
             IniFile.SetKeyText("General", "PCodeGroup", .PCodeGroup)
             IniFile.SetKeyText("General", "StationGroup", .StationGroup)
+            IniFile.SetKeyText("General", "LEW_Pct", .LEW_Pct)
+            IniFile.SetKeyText("General", "Depth_M", .Depth_M)
             For j% = 0 To .NumCols - 1
 
                 ' The key names here must match the ones ReadHeader looks up.

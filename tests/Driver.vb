@@ -95,11 +95,18 @@ Friend Module Driver
     End Function
 
     ''' <summary>
+    ''' True for a preview that has loaded its file.
+    ''' </summary>
+    Friend Function Ready(ByVal Form As Form) As Boolean
+        Return TypeOf Form Is frmPreviewData AndAlso Not Application.UseWaitCursor AndAlso CType(Form, frmPreviewData).dgvData.ColumnCount > 0
+    End Function
+
+    ''' <summary>
     ''' Continue on the preview, after Edit has changed it as a user would.
     ''' </summary>
     Friend Function Preview(Optional ByVal Edit As Action(Of frmPreviewData) = Nothing) As Func(Of Form, Boolean)
         Return Function(f)
-                   If Not TypeOf f Is frmPreviewData OrElse CType(f, frmPreviewData).dgvHeader.ColumnCount = 0 Then Return False
+                   If Not Ready(f) Then Return False
                    If Edit IsNot Nothing Then Edit(CType(f, frmPreviewData))
                    Return Click(f, "Continue")
                End Function
