@@ -213,6 +213,10 @@ Friend Class frmDataEntry
             .WRDBDataSource.Close()
             .WRDBDataSource = New DataSource.clsDataText()
             .WRDBDataSource.Initialize(.ImportFilename)
+            ' The file leaves out the Ignore columns, so the mapping follows its headings.
+            For ColNum = 0 To .NumCols - 1
+                .Columns(ColNum) = If(ColNum < .WRDBDataSource.FieldNames.Count, .WRDBDataSource.FieldNames(ColNum), "Ignore")
+            Next ColNum
             .ValidateSupport = True
             .Import(False)
 

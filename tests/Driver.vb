@@ -57,7 +57,7 @@ Friend Module Driver
     ''' Posts a click on the button of Form whose text, without "&amp;", is Text.
     ''' </summary>
     Friend Function Click(ByVal Form As Form, ByVal Text As String) As Boolean
-        Dim b As Button = FindControls(Of Button)(Form).FirstOrDefault(Function(c) c.Text.Replace("&", "") = Text)
+        Dim b As Button = FindControls(Of Button)(Form).FirstOrDefault(Function(c) c.Text.Replace("&", "").Trim = Text)
         If b Is Nothing OrElse Not b.Enabled Then Return False
         Form.BeginInvoke(New Action(AddressOf b.PerformClick))
         Return True
