@@ -458,7 +458,8 @@ Friend Class frmPreviewData
                         End If
                         imp.CCodes(j%) = ""
                         imp.Multipliers(j%) = 1
-                        imp.ConversionGroups(j%) = "(None)"
+                        ' A .wdm file's PCode column keeps the conversion group that SetDataSource gave it.
+                        If Path.GetExtension(imp.ImportFilename).ToUpper <> ".WDM" Then imp.ConversionGroups(j%) = "(None)"
                         imp.Filters(j%) = ""
                     Next j%
             End Select
