@@ -172,7 +172,8 @@ Partial Public Class clsWRDBImport
     ''' </summary>
     Private Function RecordDate(ByVal DateParts() As String, ByRef y As Integer, ByRef m As Integer, ByRef d As Integer, ByRef Minutes As Double) As Boolean
         Dim ThisDate As Date, DateText As String = arExportData(0, enumFields.dDate_Time)
-        Dim TimeText As String = If(DateParts(enumFields.tTime_DST), DateParts(enumFields.tTime))
+        ' A time column, else the default time; Nothing when neither is given.
+        Dim TimeText As String = If(If(DateParts(enumFields.tTime_DST), DateParts(enumFields.tTime)), If(mvarTime = "", Nothing, mvarTime))
         If DateText = "" Then DateText = DateParts(enumFields.tDate_Time_Comb)
         If DateText = "" And DateParts(enumFields.tDate_YMD) <> "" Then DateText = DateParts(enumFields.tDate_YMD).PadRight(14, "0"c)
 
@@ -184,8 +185,8 @@ Partial Public Class clsWRDBImport
             ElseIf Not ReadDate(DateParts(enumFields.tDate), ThisDate) Then
                 Return False
             End If
-            If TimeText IsNot Nothing Or (DateParts(enumFields.tJulian) = "" And mvarTime <> "") Then
-                If Not ReadTime(If(TimeText, mvarTime), Minutes) Then Return False
+            If TimeText IsNot Nothing Then
+                If Not ReadTime(TimeText, Minutes) Then Return False
                 ThisDate = ThisDate.Date.AddMinutes(Minutes)
             End If
         ElseIf mvarIncrementType = enumIncrement.incrTime And String.Join("", DateParts) = "" Then
@@ -200,7 +201,7 @@ Partial Public Class clsWRDBImport
                 Minutes = Val(DateParts(enumFields.tHour)) * 60 + Val(DateParts(enumFields.tMinute))
                 Return True
             End If
-            Return ReadTime(If(TimeText, mvarTime), Minutes)
+            Return ReadTime(TimeText, Minutes)
         End If
         LastRecordDate = ThisDate
         y = ThisDate.Year : m = ThisDate.Month : d = ThisDate.Day
@@ -210,7 +211,7 @@ Partial Public Class clsWRDBImport
 
     Private Function DefaultDate() As Date
         Dim Minutes As Double
-        If mvarYear < 1 Or mvarMonth < 1 Or mvarMonth > 12 Or mvarDay < 1 OrElse mvarDay > Date.DaysInMonth(mvarYear, mvarMonth) OrElse Not ReadTime(mvarTime, Minutes) Then Return Nothing
+        If mvarYear < 1 Or mvarMonth < 1 Or mvarMonth > 12 Or mvarDay < 1 OrElse mvarDay > Date.DaysInMonth(mvarYear, mvarMonth) OrElse Not ReadTime(If(mvarTime = "", Nothing, mvarTime), Minutes) Then Return Nothing
         Return New Date(mvarYear, mvarMonth, mvarDay).AddMinutes(Minutes)
     End Function
 
@@ -231,14 +232,15 @@ Partial Public Class clsWRDBImport
 
     ''' <summary>
     ''' Minutes past midnight of a time written HH:mm (or as the culture writes it) or as digits
-    ''' HHmm. A blank time counts as 00:00, which is said once.
+    ''' HHmm. No time (Nothing) and a blank time count as 00:00; a blank one is said once.
     ''' </summary>
     Private Function ReadTime(ByVal Text As String, ByRef Minutes As Double) As Boolean
-        Text = TestNull(Text, "").Trim
+        Minutes = 0
+        If Text Is Nothing Then Return True
+        Text = Text.Trim
         If Text = "" Then
             If Not BlankTimeFound Then PrintText("Blank times found; these are taken as 00:00.")
             BlankTimeFound = True
-            Minutes = 0
         ElseIf Text Like "*[!0-9]*" Then
             Dim t As Date = ParseDate(Text)
             If t = Nothing Then Return False

@@ -24,7 +24,7 @@ Namespace WRDB.DataSource
         End Function
 
         Protected Overrides Sub LoadTable(ByVal Table As String)
-            ReadText(Run("mdb-export", String.Format("-Q -d ""\t"" -D ""%Y-%m-%d %H:%M:%S"" ""{0}"" ""{1}""", mvarFileName, Table)), vbTab, True, False)
+            ReadText(Run("mdb-export", String.Format("-Q -d ""{2}"" -D ""%Y-%m-%d"" -T ""%Y-%m-%d %H:%M:%S"" ""{0}"" ""{1}""", mvarFileName, Table, vbTab)), vbTab, True, False)
         End Sub
     End Class
 
