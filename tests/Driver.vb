@@ -123,10 +123,15 @@ Friend Module Driver
                End Function
     End Function
 
-    Friend Function NewProject() As clsProject
+    ''' <summary>
+    ''' A new project database; ConvGrp, if given, is one row of its ConvGrp table (group, from, to).
+    ''' </summary>
+    Friend Function NewProject(ByVal ParamArray ConvGrp() As String) As clsProject
         Dim Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "WRDBTest", Guid.NewGuid.ToString("N"))
         IO.Directory.CreateDirectory(Dir)
-        Return New clsProject(IO.Path.Combine(Dir, "Project.sqlite"))
+        Dim Project As New clsProject(IO.Path.Combine(Dir, "Project.sqlite"))
+        If ConvGrp.Length = 3 Then Project.DB.ExecuteNonQuery("INSERT INTO ConvGrp (ConvGroup, ConvFrom, ConvTo) VALUES (@p0, @p1, @p2)", ConvGrp)
+        Return Project
     End Function
 
     ''' <summary>
@@ -153,6 +158,13 @@ Friend Module Driver
         Dim File As String = IO.Path.Combine(IO.Path.GetDirectoryName(imp.PrivateDir.TrimEnd("\"c)), Name)
         IO.File.WriteAllLines(File, Lines)
         Return File
+    End Function
+
+    ''' <summary>
+    ''' Field Index of each line.
+    ''' </summary>
+    Friend Function Column(ByVal Data As List(Of String()), ByVal Index As Integer) As String()
+        Return Data.Select(Function(r) r(Index)).ToArray
     End Function
 
     ''' <summary>

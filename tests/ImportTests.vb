@@ -4,10 +4,6 @@ Imports T = Microsoft.VisualBasic.ControlChars
 ''' The import jobs, each through ShowPreview as the host program calls it.
 ''' </summary>
 Public Class ImportTests
-    Private Shared Function Column(ByVal Data As List(Of String()), ByVal Index As Integer) As String()
-        Return Data.Select(Function(r) r(Index)).ToArray
-    End Function
-
     <Fact>
     Public Sub WideFileGivesAResultPerPCodeColumnWithItsMultiplier()
         Dim imp = NewImport("PCode", "DO;TEMP")

@@ -89,8 +89,7 @@ Public Class PreviewTests
 
     <Fact>
     Public Sub OptionsChoicesReachTheImportAndTheNextRun()
-        Dim Project = NewProject()
-        Project.DB.ExecuteNonQuery("INSERT INTO ConvGrp (ConvGroup, ConvFrom, ConvTo) VALUES (@p0, @p1, @p2)", "RC", "L", "<")
+        Dim Project = NewProject("RC", "L", "<")
         Dim imp = NewImport(Project)
         Dim File = MakeFile(imp, "o.txt", "Station_ID" & T.Tab & "Date_Time" & T.Tab & "PCode" & T.Tab & "Result", "ST1" & T.Tab & "05/01/2020" & T.Tab & "DO" & T.Tab & "L7,5")
         Dim Chosen As New List(Of String)

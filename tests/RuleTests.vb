@@ -4,10 +4,6 @@ Imports T = Microsoft.VisualBasic.ControlChars
 ''' The import rules that the jobs rest on, each group through one import.
 ''' </summary>
 Public Class RuleTests
-    Private Shared Function Column(ByVal Data As List(Of String()), ByVal Index As Integer) As String()
-        Return Data.Select(Function(r) r(Index)).ToArray
-    End Function
-
     <Fact>
     Public Sub ResultsLoseTheirCodesAndNoResultWordsAreSkipped()
         Dim imp = NewImport()
@@ -61,8 +57,7 @@ Public Class RuleTests
 
     <Fact>
     Public Sub FiltersIncrementsAndConversionGroupsSelectAndChangeValues()
-        Dim Project = NewProject()
-        Project.DB.ExecuteNonQuery("INSERT INTO ConvGrp (ConvGroup, ConvFrom, ConvTo) VALUES (@p0, @p1, @p2)", "PC", "Oxygen", "DO")
+        Dim Project = NewProject("PC", "Oxygen", "DO")
         Dim imp = NewImport(Project, "ConvGroup", "PC")
         ImportFile(imp, MakeFile(imp, "f.csv", "Station_ID,Date_Time,PCode,Result", "ST1,01/05/2020,Oxygen,1", "ST1,01/05/2020,Oxygen,2", "XX1,01/05/2020,Oxygen,3", "ST2,01/05/2020,TEMP,4", "ST1,01/05/2020,Oxygen,5"),
                    Sub(f)

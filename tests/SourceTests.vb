@@ -79,8 +79,7 @@ Public Class SourceTests
 
     <Fact>
     Public Sub WdmFileTakesThePCodeGroupAndSkipsItsScenario()
-        Dim Project = NewProject()
-        Project.DB.ExecuteNonQuery("INSERT INTO ConvGrp (ConvGroup, ConvFrom, ConvTo) VALUES (@p0, @p1, @p2)", "PC", "Oxygen", "DO")
+        Dim Project = NewProject("PC", "Oxygen", "DO")
         Dim imp = NewImport(Project, "ConvGroup", "PC")
         imp.PCodeConvGroup = "PC"
         Dim File = MakeFile(imp, "run1.wdm", "Station_ID" & T.Tab & "Date_Time" & T.Tab & "PCode" & T.Tab & "Result", "ST1" & T.Tab & "01/05/2020" & T.Tab & "Oxygen" & T.Tab & "7")
