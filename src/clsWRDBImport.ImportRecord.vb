@@ -27,7 +27,8 @@ Partial Public Class clsWRDBImport
         For i As Integer = 0 To mvarNumCols - 1
             With arFieldMapping(i)
                 If .GroupNum = enumGroups.gIgnore Then Continue For
-                Value = TestNull(Record(i), "").Trim
+                ' Record keeps the items of a longer record before it past this record's own.
+                Value = If(i < mvarDataSource.NumItems, TestNull(Record(i), ""), "").Trim
                 If Not String.IsNullOrEmpty(mvarConversionGroups(i)) Then ConvertGroup.ConvertValue(mvarConversionGroups(i), Value)
                 If Not String.IsNullOrEmpty(mvarFilters(i)) AndAlso Not Value.ToUpper Like mvarFilters(i).ToUpper Then Return True
                 Select Case .GroupNum

@@ -97,8 +97,8 @@ Friend Class frmPreviewData
     ''' <summary>
     ''' Returns False when the file's header lines are missing or too short for the detected format.
     ''' Exceptions are reported and also return False. Unless SkipPreview is set, the form values
-    ''' and any chosen header file are read first, and the header file's values override what the
-    ''' format branch took from the data file.
+    ''' and the header file's headings and format are read first. A header file's values override
+    ''' what the format branch took from the data file.
     ''' </summary>
     Public Function ReadHeader(Optional ByRef SkipPreview As Boolean = False) As Boolean
         Dim stm As System.IO.StreamReader = Nothing

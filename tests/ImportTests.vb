@@ -35,10 +35,10 @@ Public Class ImportTests
         Dim imp = NewImport()
         Dim Days = String.Join(T.Tab, Enumerable.Range(1, 31))
         Dim File = MakeFile(imp, "hd.txt", "HOURDAY" & T.Tab & "Hour day", String.Join(T.Tab, "ST1", "2", "2020", "0", "DO", "", "1"),
-                            "Time" & T.Tab & Days, "0100" & T.Tab & "7.5" & T.Tab & "7.6", "1300" & T.Tab & T.Tab & "8.1")
+                            "Time" & T.Tab & Days, "0100" & T.Tab & "7.5" & T.Tab & "7.6", "1300" & T.Tab & "8.1")
         ImportFile(imp, File)
         Dim Data = Staged(imp, "Data.txt")
-        Assert.Equal({"02/01/2020 01:00", "02/02/2020 01:00", "02/02/2020 13:00"}, Column(Data, 1))
+        Assert.Equal({"02/01/2020 01:00", "02/02/2020 01:00", "02/01/2020 13:00"}, Column(Data, 1))
         Assert.Equal({"7.5", "7.6", "8.1"}, Column(Data, 11))
         Assert.Equal("DO", Data(0)(2))
     End Sub
