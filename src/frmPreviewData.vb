@@ -115,7 +115,6 @@ Friend Class frmPreviewData
                 ' Format comes from the header file, so a saved format decides which branch below
                 ' parses the data file.
                 If HeaderFile <> "" Then
-                    IniFile = New IniFile.clsIniFile(HeaderFile, True)
                     imp.UseHeadings = GetKey(IniFile, "General", "UseHeadings", True)
                     imp.DataFormat = GetKey(IniFile, "General", "Format", enumFormat.Tabular)
                 End If
