@@ -68,6 +68,9 @@ Partial Public Class clsWRDBImport
         FillRequiredField(enumTables.tDataTable, enumFields.dLEW_Pct, mvarLEW)
         FillRequiredField(enumTables.tDataTable, enumFields.dDepth_M, mvarDepth)
         MakeUpperCase(enumTables.tDataTable, enumFields.dStation_ID, enumFields.dPCode, enumFields.dCCode, enumFields.dSCode, enumFields.dLCode, enumFields.dQCode, enumFields.dAgency, enumFields.dRCode)
+        For f As Integer = 1 To arFieldWidth(enumTables.tDataTable).Length
+            arExportData(enumTables.tDataTable, f) = FitToWidth(f, arExportData(enumTables.tDataTable, f))
+        Next
 
         If mvarFormat = enumFormat.USGS Then
             arExportData(enumTables.tStationTable, enumFields.sStation_Name) = mvar_StationName
@@ -83,14 +86,17 @@ Partial Public Class clsWRDBImport
         Dim DateFound As Boolean = RecordDate(DateParts, y, m, d, Minutes)
 
         Dim Station, PCode, CCode, RCode, ResultDate As String, Result As Double
+        ' The record's own; each result's own columns, when it has them, go before these.
+        Dim RecordStation As String = arExportData(0, enumFields.dStation_ID), RecordPCode As String = arExportData(0, enumFields.dPCode)
+        Dim RecordCCode As String = arExportData(0, enumFields.dCCode), RecordRCode As String = arExportData(0, enumFields.dRCode)
         For r As Integer = 0 To NumResults - 1
             With Results(r)
                 RCode = ""
                 If Not CheckResult(.Result, .Mult, Result, RCode) Then Continue For
-                Station = If(.Station <> "", .Station, TestNull(arExportData(0, enumFields.dStation_ID), "")).ToUpper
-                PCode = If(.PCode <> "", .PCode, TestNull(arExportData(0, enumFields.dPCode), "")).ToUpper
-                CCode = If(.CCode <> "", .CCode, TestNull(arExportData(0, enumFields.dCCode), "")).ToUpper
-                If RCode = "" Then RCode = TestNull(arExportData(0, enumFields.dRCode), "")
+                Station = FitToWidth(enumFields.dStation_ID, If(.Station <> "", .Station, RecordStation)).ToUpper
+                PCode = FitToWidth(enumFields.dPCode, If(.PCode <> "", .PCode, RecordPCode)).ToUpper
+                CCode = FitToWidth(enumFields.dCCode, If(.CCode <> "", .CCode, RecordCCode)).ToUpper
+                If RCode = "" Then RCode = RecordRCode
 
                 ResultDate = ""
                 If DateFound Then ResultDate = ResultDateText(y, IIf(._Month > 0, ._Month, m), IIf(._Day > 0, ._Day, d), IIf(._Hour > 0, ._Hour * 60, Minutes))
@@ -108,7 +114,7 @@ Partial Public Class clsWRDBImport
                 If mvarValidateSupport Then
                     ValidateRecord()
                     Dim Limits As structMinMax
-                    If dcResultMinMax.TryGetValue(PCode, Limits) AndAlso (Result < Limits.Min Or Result > Limits.Max) Then
+                    If dcResultMinMax.TryGetValue(PCode, Limits) AndAlso Result <> Double.MinValue AndAlso (Result < Limits.Min Or Result > Limits.Max) Then
                         PrintWarning(NumWarnings, "Record {0}: result {1} for PCode {2} is outside its limits ({3} to {4}).", RecNum, Result, PCode, Limits.Min, Limits.Max)
                     End If
                 End If
@@ -117,7 +123,7 @@ Partial Public Class clsWRDBImport
                 RecordSet.WriteLine(String.Join(vbTab, New String() {Station, ResultDate, PCode,
                     arExportData(0, enumFields.dLEW_Pct), arExportData(0, enumFields.dDepth_M), CCode,
                     arExportData(0, enumFields.dSCode), arExportData(0, enumFields.dLCode), arExportData(0, enumFields.dQCode),
-                    arExportData(0, enumFields.dAgency), RCode, Result.ToString(CultureInfo.InvariantCulture),
+                    arExportData(0, enumFields.dAgency), RCode, If(Result = Double.MinValue, "", Result.ToString(CultureInfo.InvariantCulture)),
                     arExportData(0, enumFields.dValidated), Now.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture),
                     arExportData(0, enumFields.dTrack_ID)}))
                 mvarNumRecordsImported += 1
@@ -148,6 +154,14 @@ Partial Public Class clsWRDBImport
         Next
 
         Return Not ProgressForm.ImportCancelled
+    End Function
+
+    ''' <summary>
+    ''' Value cut to the width of data-table field Field, as CheckSupportTable cuts the support
+    ''' tables' keys, so that a data row and its support rows meet.
+    ''' </summary>
+    Private Function FitToWidth(ByVal Field As enumFields, ByVal Value As String) As String
+        Return Trim(Left(Value, arFieldWidth(enumTables.tDataTable)(Field - 1)))
     End Function
 
     ''' <summary>

@@ -1685,7 +1685,8 @@ Partial Public Class clsWRDBImport
     ''' <summary>
     ''' Returns the number in Result and the one-character code in RCode. The column multiplier is
     ''' applied first, then the global multiplier. False means the value is skipped: it is blank, a
-    ''' no-result word, or text that is neither a number nor a code followed by a number.
+    ''' no-result word, or text that is neither a number nor a code followed by a number. A code
+    ''' with no number gives True with Result left at Double.MinValue.
     ''' </summary>
     Private Function CheckResult(ByVal FieldValue As String, ByVal Multiplier As String, ByRef Result As Double, ByRef RCode As String) As Boolean
         ' Persists across calls on this instance. This Static hides the class field NumWarnings of
@@ -1763,6 +1764,8 @@ Partial Public Class clsWRDBImport
                     Return False
                 Else
                     Result = ParseNumber(TempResult)
+                    ' A code with no number: no result to multiply.
+                    If Result = Double.MinValue Then Return True
                 End If
             End If
             ' C2F turns 20 into 68 and F2C turns 212 into 100. COEF2C divides by 10 first, so 680

@@ -70,4 +70,38 @@ Public Class RuleTests
         Assert.Equal({"1", "5"}, Column(Data, 11))
         Assert.Equal({"DO", "DO"}, Column(Data, 2))
     End Sub
+
+    <Fact>
+    Public Sub EachResultKeepsItsOwnPCodeAndCCode()
+        Dim imp = NewImport("PCode", "TEMP;DO;PH", "CCode", "GR")
+        ImportFile(imp, MakeFile(imp, "p.csv", "Station_ID,Date_Time,TEMP,PCode,Result", "RIV01,03/04/2025 08:30,20,DO,7.2", "RIV01,03/04/2025 09:30,21,PH,6.9"),
+                   Sub(f) f.dgvHeader(2, 1).Value = "GR")
+        Dim Data = Staged(imp, "Data.txt")
+        Assert.Equal({"TEMP", "DO", "TEMP", "PH"}, Column(Data, 2))
+        Assert.Equal({"GR", "", "GR", ""}, Column(Data, 5))
+        Assert.Equal({"20", "7.2", "21", "6.9"}, Column(Data, 11))
+    End Sub
+
+    <Fact>
+    Public Sub DataFieldsAreCutToTheirWidthsAsTheSupportKeysAre()
+        Dim imp = NewImport("Station", "ST1")
+        ImportFile(imp, MakeFile(imp, "w.csv", "Station_ID,Date_Time,PCode,Agency,Result", "ST1,01/05/2020,DISSOLVED OXYGEN (DO),GAEPD,7"))
+        Dim Data = Staged(imp, "Data.txt").Single
+        Assert.Equal({"DISSOLVED", "GAE"}, {Data(2), Data(9)})
+        Assert.Equal("DISSOLVED", Staged(imp, "PCodes.txt").Single()(0))
+        Assert.Equal("GAE", Staged(imp, "Agencies.txt").Single()(0))
+    End Sub
+
+    <Fact>
+    Public Sub CodeWithoutNumberHasBlankResultAndNoLimitWarning()
+        Dim imp = NewImport("PCode", "DO")
+        imp.SetValidPCodeLimits("DO", 0, 20)
+        Dim Log As String = ""
+        imp.ImportFilename = MakeFile(imp, "nd.csv", "Station_ID,Date_Time,PCode,Result", "ST1,01/05/2020,DO,ND", "ST1,01/06/2020,DO,7.5")
+        Run(Sub() imp.ShowPreview(Nothing), Preview(), Progress(Sub(s) Log = s))
+        Dim Data = Staged(imp, "Data.txt")
+        Assert.Equal({"<", ""}, Column(Data, 10))
+        Assert.Equal({"", "7.5"}, Column(Data, 11))
+        Assert.DoesNotContain("outside its limits", Log)
+    End Sub
 End Class
