@@ -125,6 +125,8 @@ Namespace WRDB.DataSource
                 Case &H2 ' date, days counted from year 0
                     PX_SdnToGregorian(Marshal.ReadInt64(Val, 8) + 1721425, y, m, d)
                     Return New Date(y, m, d).ToString("yyyy-MM-dd")
+                Case &H14 ' time, milliseconds since midnight
+                    Return Date.MinValue.AddMilliseconds(Marshal.ReadInt64(Val, 8)).ToString("HH:mm:ss")
                 Case &H15 ' timestamp, milliseconds counted from year 0
                     Dim ms As Double = BitConverter.Int64BitsToDouble(Marshal.ReadInt64(Val, 8))
                     PX_SdnToGregorian(CLng(Math.Floor(ms / 86400000)) + 1721425, y, m, d)

@@ -31,17 +31,22 @@ Module modHost
         Import.WDMScenario = WDMScenario
         LoadValidLists(Import, Project)
 
+        Dim Imported As Boolean
         If DataEntry Then
             Dim EntryFile As String = If(Files.Count > 0, Files(0), IO.Path.Combine(clsProject.TempPath, "DataEntry.txt"))
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(EntryFile))
             IO.File.WriteAllText(EntryFile, "")
             Import.ImportFilename = EntryFile
-            Import.ShowDataEntry(Nothing)
+            Imported = Import.ShowDataEntry(Nothing)
         Else
             Import.ImportFilename = String.Join(";", Files)
-            Import.ShowPreview(Nothing)
+            Imported = Import.ShowPreview(Nothing)
         End If
-        Console.WriteLine("{0} records imported; staging files are in {1}", Import.NumRecordsImported, Import.PrivateDir)
+        If Not Imported Then
+            Console.WriteLine("The import was cancelled.")
+        Else
+            Console.WriteLine("{0} records imported; staging files are in {1}", Import.NumRecordsImported, Import.PrivateDir)
+        End If
     End Sub
 
     ''' <summary>
