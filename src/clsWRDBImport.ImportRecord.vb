@@ -172,7 +172,7 @@ Partial Public Class clsWRDBImport
         Dim Fields() As enumFields = {enumFields.dStation_ID, enumFields.dPCode, enumFields.dCCode, enumFields.dRCode, enumFields.dQCode, enumFields.dAgency}
         Dim Tables() As enumTables = {enumTables.tStationTable, enumTables.tPCodeTable, enumTables.tCCodeTable, enumTables.tRCodeTable, enumTables.tQCodeTable, enumTables.tAgencyTable}
         For i As Integer = 0 To Fields.Length - 1
-            Dim Value As String = Trim(Left(arExportData(0, Fields(i)), arFieldWidth(Tables(i))(0))).ToUpper
+            Dim Value As String = arExportData(0, Fields(i)).ToUpper
             If Value <> "" AndAlso Not FieldListContains(Tables(i), Value) Then
                 PrintWarning(NumWarnings, "Record {0}: {1} '{2}' is not in the {3} support table.", RecNum, Split(mvarDataFieldList, ";")(Fields(i) - 1), Value, TableName(Tables(i) - 1))
                 CheckSupportTable(Tables(i), Value)
