@@ -17,7 +17,7 @@ Public Class clsConvertGroup
             While Row IsNot Nothing AndAlso Row.Read
                 dctConversion.Add(Row.GetString(0).ToUpper, Row.GetString(1).ToUpper)
             End While
-            Row.Close()
+            If Row IsNot Nothing Then Row.Close()
             dctConversionGroup.Add(ConvGroup.ToUpper, dctConversion)
         Next
     End Sub

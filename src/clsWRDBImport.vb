@@ -418,7 +418,8 @@ Partial Public Class clsWRDBImport
                 Dim frmSel As New frmSelect(False)
                 frmSel.Text = "Select Desired Sheet"
                 frmSel.lstItems.Items.AddRange(xls.SheetNames.ToArray)
-                If frmSel.ShowDialog = DialogResult.Cancel Then Exit Sub
+                ' Nothing here makes ShowPreview stop for this file.
+                If frmSel.ShowDialog = DialogResult.Cancel Then xls.Close() : mvarDataSource = Nothing : Exit Sub
                 SheetName = frmSel.lstItems.Text
                 frmSel = Nothing
             End If
@@ -431,7 +432,7 @@ Partial Public Class clsWRDBImport
             ' Only a first line starting with a WRDB format keyword sends the sheet through the
             ' text reader, with ".TXT" steering the Select below to header detection. Any other
             ' sheet is read as a table, with SheetName as its active table.
-            Dim Header As String = srXLS.ReadLine.ToUpper
+            Dim Header As String = If(srXLS.ReadLine, "").ToUpper
             If Header.StartsWith("TABULAR") Or Header.StartsWith("HOURDAY") Or _
                Header.StartsWith("DATEHOUR") Or Header.StartsWith("DAYMONTH") Then
                 mvarImportFilename = filTempFile 'it's an actual data file that has been saved as a txt
@@ -1407,10 +1408,10 @@ Partial Public Class clsWRDBImport
                 Dim blnDirectImport As Boolean = True
                 ' Tries the data table first, then tables 7 to 19. The first table that every
                 ' mapped column fits is copied whole, and the import returns. Columns mapped to
-                ' the data table or ignored never block a table. Once any column blocks,
-                ' blnDirectImport stays False for every later table.
+                ' the data table or ignored never block a table.
                 For TempTable As clsWRDBImport.enumTables = clsWRDBImport.enumTables.tDataTable To 19
                     If TempTable = clsWRDBImport.enumTables.tDataTable Or (TempTable >= clsWRDBImport.enumTables.tStationTable And TempTable <= clsWRDBImport.enumTables.tValidationTable) Then
+                        blnDirectImport = True
                         ' Indexed by table number plus one. Entries 2 to 7 fill the unused table
                         ' numbers 1 to 6.
                         Dim TempField As enumFields = Choose((TempTable) + 1, enumFields.dStation_ID, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, enumFields.sStation_ID, enumFields.pPCode, enumFields.cCCode, enumFields.rRCode, enumFields.qQCode, enumFields.bBranch_ID, enumFields.sgStationGroup, enumFields.pgPCodeGroup, enumFields.cgConvGroup, enumFields.aAgency, enumFields.fFIPS_Code, enumFields.wWQX_AnalyticalMethodIDContext, enumFields.vField_Name, enumFields.sStation_ID, enumFields.pPCode) 'first field in table
@@ -1962,7 +1963,7 @@ Partial Public Class clsWRDBImport
             arFieldWidth(enumTables.tAgencyTable) = New Integer() {3, 30, 30}
             arFieldWidth(enumTables.tFIPSCodes) = New Integer() {99, 50, 2}
             arFieldWidth(enumTables.tWQXMethods) = New Integer() {20, 20, 120, 25, 500}
-            arFieldWidth(enumTables.tValidationTable) = New Integer() {40, 120}
+            arFieldWidth(enumTables.tValidationTable) = New Integer() {40, 40, 120}
 
             mvarDelimiters = vbTab
             mvarOtherDelimiter = GetSetting("WRDBImport", "General", "OtherDelimiter", "|")

@@ -368,7 +368,7 @@ Friend Class frmDataEntry
             'to be in this row.
             PriorDate = dgvData(0, e.RowIndex - 1).Value
             Increment = WRDBImport.AutoIncrement
-            If Increment = "No Auto Increment" Then Exit Sub
+            If Increment = "No Auto Increment" Or Increment = "Ignore" Then Exit Sub
 
             ' For example, a prior value of 08:00 gives 08:15 with "15 Minutes". "1 Month" uses
             ' AddMonths, so day 31 becomes the last day of a shorter month.

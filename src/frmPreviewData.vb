@@ -366,7 +366,7 @@ Friend Class frmPreviewData
 
                     ' now we're at the header line
                     ' with current format, always assume tab-delimited
-                    Dim strHeader() As String = strLine.Split(New Char() {vbTab})
+                    Dim strHeader() As String = If(strLine, "").Split(New Char() {vbTab})
                     imp.NumCols = strHeader.Length
 
                     ' A single column means the line had no tabs and does not match this layout.

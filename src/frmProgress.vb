@@ -113,15 +113,19 @@ Friend Class frmProgress
                 Frame1.Text = String.Format("Time Until Auto-Continue: {0:0} sec.", WRDBImport.AutoContinueDelay - (Timer - Start))
                 If ImportCancelled Then Exit While
             End While
-            btnCancel.Enabled = False
-            btnContinue.PerformClick()
-        Else
-            ' This polls and pumps messages until a button sets DialogResult.
-            Do
-                Threading.Thread.Sleep(100)
-                Application.DoEvents()
-            Loop While DialogResult = Windows.Forms.DialogResult.None
+            ' An unchecked box leaves the import waiting for a button below.
+            If chkAutoContinue.Checked Or DialogResult <> Windows.Forms.DialogResult.None Then
+                btnCancel.Enabled = False
+                btnContinue.PerformClick()
+            Else
+                Frame1.Text = "Percent Complete"
+            End If
         End If
+        ' This polls and pumps messages until a button sets DialogResult.
+        Do
+            Threading.Thread.Sleep(100)
+            Application.DoEvents()
+        Loop While DialogResult = Windows.Forms.DialogResult.None
     End Sub
 
 End Class

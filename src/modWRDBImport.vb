@@ -116,7 +116,7 @@ Module modWRDBImport
         ' Sorted requires List to be in ascending order.
         If Sorted Then
             i = Array.BinarySearch(a, Target)
-            If i = -1 Then Return 0 Else Return i + 1
+            If i < 0 Then Return 0 Else Return i + 1
         End If
         'Does a reverse linear search because most used items are on bottom of list
         For High = UBound(a) To LBound(a) Step -1

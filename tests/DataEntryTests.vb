@@ -44,7 +44,7 @@ Public Class DataEntryTests
     <Fact>
     Public Sub DateColumnChoiceFillsTheNextDate()
         Dim imp = NewEntry()
-        Dim Filled As Object = Nothing
+        Dim Filled As Object = Nothing, Ignored As Object = Nothing
         Run(Sub() imp.ShowDataEntry(Nothing),
             Function(f)
                 If Not Ready(f) Then Return False
@@ -65,9 +65,13 @@ Public Class DataEntryTests
                     .Item(0, 0).Value = New Date(2020, 1, 5, 23, 0, 0)
                     .CurrentCell = .Item(1, 1)
                     Filled = .Item(0, 1).Value
+                    imp.AutoIncrement = "Ignore"
+                    .CurrentCell = .Item(1, 2)
+                    Ignored = .Item(0, 2).Value
                 End With
                 Return Click(f, "Cancel")
             End Function)
         Assert.Equal(New Date(2020, 1, 6, 0, 0, 0), Filled)
+        Assert.Null(Ignored)
     End Sub
 End Class

@@ -100,6 +100,10 @@ Public Class ImportTests
         Run(Sub() imp.ShowPreview(Nothing), Preview(), Answer("OK"), Progress())
         Assert.Empty(Staged(imp, "Data.txt"))
         Assert.Equal({"ST2", "New station"}, Staged(imp, "Stations.txt").Single.Take(2).ToArray)
+
+        imp.ImportFilename = MakeFile(imp, "valid.csv", "Field_Name,Valid_Value", "StationType,Lake")
+        Run(Sub() imp.ShowPreview(Nothing), Preview(), Answer("OK"), Progress())
+        Assert.Equal({"STATIONTYPE", "Lake"}, Staged(imp, "Validation.txt").Single.Take(2).ToArray)
     End Sub
 
     <Fact>
@@ -134,5 +138,14 @@ Public Class ImportTests
         Run(Sub() Result = imp.ShowPreview(Nothing), Preview(), Function(f) TypeOf f Is frmProgress AndAlso CType(f, frmProgress).btnCancel.Enabled AndAlso Click(f, "Cancel"), Answer("Yes"))
         Assert.False(Result)
         Assert.Equal(Length, New IO.FileInfo(Log).Length)
+
+        ' Unchecking the box during the countdown waits for Continue.
+        imp.AutoContinue = True
+        Run(Sub() imp.ShowPreview(Nothing), Preview(),
+            Function(f)
+                If Not TypeOf f Is frmProgress OrElse Not CType(f, frmProgress).btnCancel.Enabled Then Return False
+                CType(f, frmProgress).chkAutoContinue.Checked = False
+                Return True
+            End Function, Progress())
     End Sub
 End Class

@@ -33,6 +33,12 @@ Public Class SourceTests
         imp.ImportFilename = TestFile("book.xls")
         Run(Sub() imp.ShowPreview(Nothing), Preview(), Progress())
         Assert.Equal({"ST1", "01/05/2020 10:00", "7.5", "ST2", "01/05/2020 11:00", "20"}, Values(imp, 0, 1, 11))
+
+        ' Cancelling the sheet of a second file stops the import without a preview of the first.
+        imp = NewImport()
+        imp.ImportFilename = MakeFile(imp, "a.csv", "Station_ID,Date_Time,PCode,Result", "ST1,01/05/2020 10:00,DO,7.5") & ";" & TestFile("book.xlsx")
+        Run(Sub() imp.ShowPreview(Nothing), Preview(), Answer("No"), Function(f) TypeOf f Is WRDB.frmSelect AndAlso Click(f, "Cancel"))
+        Assert.Null(imp.WRDBDataSource)
     End Sub
 
     <Fact>
