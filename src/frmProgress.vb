@@ -121,11 +121,13 @@ Friend Class frmProgress
                 Frame1.Text = "Percent Complete"
             End If
         End If
-        ' This polls and pumps messages until a button sets DialogResult.
-        Do
-            Threading.Thread.Sleep(100)
-            Application.DoEvents()
-        Loop While DialogResult = Windows.Forms.DialogResult.None
+        If DialogResult = Windows.Forms.DialogResult.None Then
+            ' This polls and pumps messages until a button sets DialogResult.
+            Do
+                Threading.Thread.Sleep(100)
+                Application.DoEvents()
+            Loop While DialogResult = Windows.Forms.DialogResult.None
+        End If
     End Sub
 
 End Class
