@@ -1409,7 +1409,7 @@ Partial Public Class clsWRDBImport
                 ' Tries the data table first, then tables 7 to 19. The first table that every
                 ' mapped column fits is copied whole, and the import returns. Columns mapped to
                 ' the data table or ignored never block a table.
-                For TempTable As clsWRDBImport.enumTables = clsWRDBImport.enumTables.tDataTable To 19
+                For TempTable As clsWRDBImport.enumTables = clsWRDBImport.enumTables.tDataTable To clsWRDBImport.enumTables.tMaxTable
                     If TempTable = clsWRDBImport.enumTables.tDataTable Or (TempTable >= clsWRDBImport.enumTables.tStationTable And TempTable <= clsWRDBImport.enumTables.tValidationTable) Then
                         blnDirectImport = True
                         ' Indexed by table number plus one. Entries 2 to 7 fill the unused table
@@ -1484,8 +1484,8 @@ Partial Public Class clsWRDBImport
                 ' Indexed by format, this is the number of leading rows read and discarded:
                 ' Tabular 5, HourDay, DateHour and DayMonth 3, DataTable 0, USGS 1. PCS and WQX
                 ' fall outside the list, so Choose returns Nothing and the count becomes 0.
-                Dim HourIncrement As Short = Choose((mvarFormat) + 1, 5, 3, 3, 3, 0, 1)
-                For AutoratorRows As Short = 1 To HourIncrement
+                Dim NumHeaderRows As Short = Choose((mvarFormat) + 1, 5, 3, 3, 3, 0, 1)
+                For HeaderRow As Short = 1 To NumHeaderRows
                     mvarDataSource.Read()
                 Next
             End If
@@ -1592,7 +1592,7 @@ Partial Public Class clsWRDBImport
                 RecordSet = Nothing
             End If
             ' Closes support files 7 to 19 even when the import stops part way.
-            For i As Integer = 7 To 19
+            For i As Integer = enumTables.tStationTable To enumTables.tValidationTable
                 FileClose(filSupport(i))
             Next
         End Try
@@ -1655,10 +1655,10 @@ Partial Public Class clsWRDBImport
     ''' that CheckSupportTable added.
     ''' </summary>
     Public Sub SetValidPCodeLimits(ByVal PCode As String, ByVal Min As Double, ByVal Max As Double)
-        Dim blnDictionary As New structMinMax
-        blnDictionary.Min = Min
-        blnDictionary.Max = Max
-        dcResultMinMax.Add(PCode, blnDictionary)
+        Dim MinMax As New structMinMax
+        MinMax.Min = Min
+        MinMax.Max = Max
+        dcResultMinMax.Add(PCode, MinMax)
     End Sub
 
     ''' <summary>
@@ -1695,8 +1695,8 @@ Partial Public Class clsWRDBImport
         Static NumWarnings As Integer
         Dim TempChar As Short
         Dim TempNum As Double
-        Dim MultChar As Short, ResultChar As Short
-        Dim str1 As String
+        Dim NumDigits As Short, MultDigits As Short
+        Dim strMultiplier As String
 
         Dim TempResult As String = modCommon.TestNull(FieldValue, "").Trim.ToUpper
         'remove carraige returns that got imbedded in text file
@@ -1786,7 +1786,7 @@ Partial Public Class clsWRDBImport
 
             ' A global multiplier of 0 is treated as 1 and is stored back as 1.
             If mvarMultiplier = 0 Then mvarMultiplier = 1
-            str1 = CStr(mvarMultiplier)
+            strMultiplier = CStr(mvarMultiplier)
             Result = Result * mvarMultiplier
 
             ' Rounding happens only when some multiplier or conversion was applied; otherwise the
@@ -1798,22 +1798,22 @@ Partial Public Class clsWRDBImport
                 ' less its exponent, the decimals in the column multiplier, and the decimals in
                 ' the global multiplier. "2.5" times "1.5" gives 3.75 with one digit, so 3.8.
                 ' "1.5E3" contributes 3 - 3 = 0 digits.
-                MultChar = InStr(TempResult, ".")
-                If MultChar Then MultChar = Len(TempResult) - MultChar 'get number of digits past result
+                NumDigits = InStr(TempResult, ".")
+                If NumDigits Then NumDigits = Len(TempResult) - NumDigits 'get number of digits past result
                 TempChar = InStr(TempResult, "E") 'EMAP 2005 code has E as a valid RCode
-                If TempChar Then MultChar = MultChar - Val(Mid(TempResult, TempChar + 1))
+                If TempChar Then NumDigits = NumDigits - Val(Mid(TempResult, TempChar + 1))
                 'each real digit in log without decimal is additive
-                ResultChar = InStr(Multiplier, ".")
-                If ResultChar Then ResultChar = Len(Multiplier) - ResultChar 'get number of digits past result
-                If ResultChar > MultChar Then MultChar = ResultChar 'arbitrarily use most digits past decimal point
-                ResultChar = InStr(str1, ".")
-                If ResultChar Then ResultChar = Len(str1) - ResultChar 'get number of digits past result
-                If ResultChar > MultChar Then MultChar = ResultChar 'arbitrarily use most digits past decimal point
+                MultDigits = InStr(Multiplier, ".")
+                If MultDigits Then MultDigits = Len(Multiplier) - MultDigits 'get number of digits past result
+                If MultDigits > NumDigits Then NumDigits = MultDigits 'arbitrarily use most digits past decimal point
+                MultDigits = InStr(strMultiplier, ".")
+                If MultDigits Then MultDigits = Len(strMultiplier) - MultDigits 'get number of digits past result
+                If MultDigits > NumDigits Then NumDigits = MultDigits 'arbitrarily use most digits past decimal point
                 'unit conversion expects at least two digits
-                If ListItem(Multiplier, "C2F;F2C;COEF2C", False) Then MultChar = 2
+                If ListItem(Multiplier, "C2F;F2C;COEF2C", False) Then NumDigits = 2
 
                 ' Math.Round without a mode rounds midpoints to the even digit.
-                Result = System.Math.Round(Result, MultChar)
+                Result = System.Math.Round(Result, NumDigits)
 
             End If
 
@@ -1867,16 +1867,16 @@ Partial Public Class clsWRDBImport
     ''' Uses the same culture rule as ParseNumber. Failure returns Nothing, which is Date.MinValue.
     ''' </summary>
     Private Function ParseDate(ByRef DateTime As String) As Date
-        Dim dblParse As Date
+        Dim dteParse As Date
         If CultureName.StartsWith("(") Then
-            If Date.TryParse(DateTime, dblParse) Then
-                Return dblParse
+            If Date.TryParse(DateTime, dteParse) Then
+                Return dteParse
             Else
                 Return Nothing
             End If
         Else
-            If Date.TryParse(DateTime, CultureInfo.GetCultureInfo(CultureName).DateTimeFormat, DateTimeStyles.AssumeLocal, dblParse) Then
-                Return dblParse
+            If Date.TryParse(DateTime, CultureInfo.GetCultureInfo(CultureName).DateTimeFormat, DateTimeStyles.AssumeLocal, dteParse) Then
+                Return dteParse
             Else
                 Return Nothing
             End If
@@ -1990,9 +1990,8 @@ Partial Public Class clsWRDBImport
     ''' </summary>
     Private Function MapColumnsToFields(Optional ByRef PromptForJulian As Boolean = True) As Boolean
         'Return False if the user cancels the mapping.
-        ' Indexed by data-table field number (1 Station_ID, 2 Date_Time, 3 PCode, 11 RCode, 12
-        ' Result), despite the name.
-        Dim DateTimeFound(15) As Boolean
+        ' Indexed by data-table field number.
+        Dim FieldFound(15) As Boolean
         Dim i As Short
         Dim Group As enumGroups
         Dim tempYear As String
@@ -2017,33 +2016,33 @@ Partial Public Class clsWRDBImport
                             arFieldMapping(i).ItemNum = 0
                         ' For a plain field of the data table or of a support table, the group
                         ' number doubles as the table number.
-                        Case 0, enumGroups.gStationTable To 19
+                        Case enumGroups.gDataTable, enumGroups.gStationTable To enumGroups.gValidationTable
                             arFieldMapping(i).TableNum = Group
                             arFieldMapping(i).FieldNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
                             arFieldMapping(i).GroupNum = enumGroups.gNotApplicable
                             arFieldMapping(i).ItemNum = 0
                         ' All date and time parts feed Date_Time, field 2; item 4 is Time_DST.
-                        Case 1
+                        Case enumGroups.gDateFields
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
-                            arFieldMapping(i).FieldNum = 2
+                            arFieldMapping(i).FieldNum = enumFields.dDate_Time
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
-                            If arFieldMapping(i).ItemNum = 4 Then mvarDST = True
+                            If arFieldMapping(i).ItemNum = enumFields.tTime_DST Then mvarDST = True
                         ' For day, hour and month columns, ItemNum is the day, hour or month
                         ' number: "Day 5" gives 5 and "Mar" gives 3.
-                        Case 2, 3, 4
+                        Case enumGroups.gDayFields, enumGroups.gHourFields, enumGroups.gMonthFields
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
-                            arFieldMapping(i).FieldNum = 2
+                            arFieldMapping(i).FieldNum = enumFields.dDate_Time
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False) '= y (y+1): Date,time,time_dst
-                        Case 5
+                        Case enumGroups.gStoretFields
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
                             ' Storet columns have no field of their own; ItemNum alone tells which
                             ' one it is.
                             arFieldMapping(i).FieldNum = Nothing
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
-                        Case 6
+                        Case enumGroups.gConvertFields
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
@@ -2051,14 +2050,14 @@ Partial Public Class clsWRDBImport
                             arFieldMapping(i).FieldNum = Choose(arFieldMapping(i).ItemNum, enumFields.dPCode, enumFields.dRCode, enumFields.dStation_ID)
                         ' A column named after a PCode or a station holds results, field 12.
                         ' ItemNum is its position in that list.
-                        Case 21
+                        Case enumGroups.gPCodeList
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
-                            arFieldMapping(i).FieldNum = 12
+                            arFieldMapping(i).FieldNum = enumFields.dResult
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
-                        Case 20
+                        Case enumGroups.gStationList
                             arFieldMapping(i).TableNum = clsWRDBImport.enumTables.tDataTable
-                            arFieldMapping(i).FieldNum = 12
+                            arFieldMapping(i).FieldNum = enumFields.dResult
                             arFieldMapping(i).GroupNum = Group
                             arFieldMapping(i).ItemNum = ListItem(mvarColumns(i), ValidHeading(Group), False)
                     End Select
@@ -2067,7 +2066,7 @@ Partial Public Class clsWRDBImport
             Next
             ' When no group matches, the For loop runs to completion and leaves Group one past
             ' gMaxGroup, at 23. This test relies on that.
-            If Group > 22 Then
+            If Group > enumGroups.gMaxGroup Then
                 MsgBox("Unable to map name in cell to standard item: " & mvarColumns(i), MsgBoxStyle.OkOnly + MsgBoxStyle.Critical, "Error")
                 Return False
             End If
@@ -2076,42 +2075,42 @@ Partial Public Class clsWRDBImport
         For i = 0 To mvarNumCols - 1
             With arFieldMapping(i)
                 If .TableNum = clsWRDBImport.enumTables.tDataTable Then
-                    If .FieldNum = 1 Then
-                        DateTimeFound(1) = True
-                    ElseIf .FieldNum = 3 Or .GroupNum = enumGroups.gPCodeList Then
-                        DateTimeFound(3) = True
-                        DateTimeFound(12) = True
-                    ElseIf .FieldNum = 2 Or .GroupNum = enumGroups.gDateFields Then
-                        DateTimeFound(2) = True
-                    ElseIf .FieldNum = 12 Then
-                        DateTimeFound(12) = True
+                    If .FieldNum = enumFields.dStation_ID Then
+                        FieldFound(enumFields.dStation_ID) = True
+                    ElseIf .FieldNum = enumFields.dPCode Or .GroupNum = enumGroups.gPCodeList Then
+                        FieldFound(enumFields.dPCode) = True
+                        FieldFound(enumFields.dResult) = True
+                    ElseIf .FieldNum = enumFields.dDate_Time Or .GroupNum = enumGroups.gDateFields Then
+                        FieldFound(enumFields.dDate_Time) = True
+                    ElseIf .FieldNum = enumFields.dResult Then
+                        FieldFound(enumFields.dResult) = True
                     End If
                 End If
 
                 Select Case .GroupNum
                     Case enumGroups.gStationList
-                        DateTimeFound(1) = True
-                        DateTimeFound(12) = True
+                        FieldFound(enumFields.dStation_ID) = True
+                        FieldFound(enumFields.dResult) = True
                     Case enumGroups.gPCodeList
-                        DateTimeFound(3) = True
-                        DateTimeFound(12) = True
+                        FieldFound(enumFields.dPCode) = True
+                        FieldFound(enumFields.dResult) = True
                     Case enumGroups.gStoretFields
                         Select Case .ItemNum
-                            Case 1
-                                DateTimeFound(3) = True
-                            Case 2
-                                DateTimeFound(11) = True
-                            Case 3
-                                DateTimeFound(1) = True
+                            Case enumFields.oPCode_Storet
+                                FieldFound(enumFields.dPCode) = True
+                            Case enumFields.oRCode_Storet
+                                FieldFound(enumFields.dRCode) = True
+                            Case enumFields.oStation_ID_Storet
+                                FieldFound(enumFields.dStation_ID) = True
                         End Select
                     Case enumGroups.gDateFields
                         Select Case .ItemNum
-                            Case 3, 11
+                            Case enumFields.tTime, enumFields.tHour
                                 PrintText("Using standard time...")
-                            Case 4
+                            Case enumFields.tTime_DST
                                 mvarDST = True
                                 PrintText("Converting from daylight saving time to standard time...")
-                            Case 5 'julian
+                            Case enumFields.tJulian
                                 If PromptForJulian Then
                                     Beep()
                                     PrintText("")
@@ -2133,9 +2132,9 @@ Partial Public Class clsWRDBImport
                                     Loop While JulianYear <= 0
                                 End If
                         End Select
-                    Case 2, 3, 4
-                        DateTimeFound(2) = True
-                        DateTimeFound(12) = True
+                    Case enumGroups.gDayFields, enumGroups.gHourFields, enumGroups.gMonthFields
+                        FieldFound(enumFields.dDate_Time) = True
+                        FieldFound(enumFields.dResult) = True
                 End Select
             End With
         Next
@@ -2149,13 +2148,13 @@ Partial Public Class clsWRDBImport
         Else
             ' Defaults set outside the file count as present, and a nonzero DataYear stands in for
             ' Date_Time.
-            If mvarStationID <> "" Then DateTimeFound(1) = True
-            If mvarYear <> 0 Then DateTimeFound(2) = True
-            If mvarPCode <> "" Then DateTimeFound(3) = True
+            If mvarStationID <> "" Then FieldFound(enumFields.dStation_ID) = True
+            If mvarYear <> 0 Then FieldFound(enumFields.dDate_Time) = True
+            If mvarPCode <> "" Then FieldFound(enumFields.dPCode) = True
 
             Dim RequiredFieldList As String = ""
             For y = 1 To 4
-                If Not DateTimeFound(Choose(y, enumFields.dStation_ID, enumFields.dDate_Time, enumFields.dPCode, clsWRDBImport.enumFields.dResult)) Then RequiredFieldList &= IIf(RequiredFieldList = "", "", ", ") & Choose(y, "Station_ID", "Date_Time", "PCode", "Result")
+                If Not FieldFound(Choose(y, enumFields.dStation_ID, enumFields.dDate_Time, enumFields.dPCode, clsWRDBImport.enumFields.dResult)) Then RequiredFieldList &= IIf(RequiredFieldList = "", "", ", ") & Choose(y, "Station_ID", "Date_Time", "PCode", "Result")
             Next
             If Not String.IsNullOrEmpty(RequiredFieldList) Then
                 If WarningMsgFmt("The following required data fields were missing so data cannot be " & _
@@ -2196,8 +2195,7 @@ Partial Public Class clsWRDBImport
         IndexValue = Trim(Left(IndexValue, arFieldWidth(TableNum)(0))).ToUpper
         If Trim(IndexValue) <> "" Then
 
-            Dim blnFieldListContains As Boolean = Not FieldListContains(TableNum, IndexValue)
-            If blnFieldListContains Then
+            If Not FieldListContains(TableNum, IndexValue) Then
                 NumSupportRecordsAdded += 1
                 If ValidList(TableNum) Is Nothing Then ValidList(TableNum) = New StringBuilder
                 ValidList(TableNum).Append(";" & IndexValue)
@@ -2219,9 +2217,9 @@ Partial Public Class clsWRDBImport
                 ' A group row pairs the group name with the current record's Station_ID or PCode
                 ' from the data-table fields.
                 If TableNum = enumTables.tStationGroupTable Then
-                    Print(filSupport(TableNum), vbTab & arExportData(0, 1))
+                    Print(filSupport(TableNum), vbTab & arExportData(enumTables.tDataTable, enumFields.dStation_ID))
                 ElseIf TableNum = enumTables.tPCodeGroupTable Then
-                    Print(filSupport(TableNum), vbTab & arExportData(0, 3))
+                    Print(filSupport(TableNum), vbTab & arExportData(enumTables.tDataTable, enumFields.dPCode))
                 Else
                     'not all fields needed
                     For i As Short = 2 To UBound(TempStr) - LBound(TempStr) + 1
