@@ -418,7 +418,6 @@ Partial Public Class clsWRDBImport
                 Dim frmSel As New frmSelect(False)
                 frmSel.Text = "Select Desired Sheet"
                 frmSel.lstItems.Items.AddRange(xls.SheetNames.ToArray)
-                ' Nothing here makes ShowPreview stop for this file.
                 If frmSel.ShowDialog = DialogResult.Cancel Then xls.Close() : mvarDataSource = Nothing : Exit Sub
                 SheetName = frmSel.lstItems.Text
                 frmSel = Nothing
@@ -458,7 +457,6 @@ Partial Public Class clsWRDBImport
                     "will you choose selected stations and PCodes, map them to values used in this " & _
                     "Project, and perform filtering.\n\n" & _
                     "Do you want to continue with import anyway?", "", Nothing, False, "WRDB Warning") = DialogResult.Cancel Then
-                    ' Nothing here makes ShowPreview stop for this file.
                     mvarDataSource = Nothing
                     Exit Sub
                 End If
