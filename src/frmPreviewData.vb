@@ -491,13 +491,13 @@ Friend Class frmPreviewData
                 imp.Depth_M = GetKey(IniFile, "General", "Depth_M", "")
                 ' Column keys are one-based: column 0 is stored under key "1". SaveHeader writes
                 ' them the same way.
-                For j1% = 0 To imp.NumCols - 1
-                    imp.CCodes(j1%) = GetKey(IniFile, "CCodes", j1% + 1, "")
-                    imp.Columns(j1%) = GetKey(IniFile, "Columns", j1% + 1, "")
-                    imp.Multipliers(j1%) = GetKey(IniFile, "Multipliers", j1% + 1, 1)
-                    imp.ConversionGroups(j1%) = GetKey(IniFile, "ConversionGroups", j1% + 1, "(None)")
-                    imp.Filters(j1%) = GetKey(IniFile, "Filters", j1% + 1, "")
-                Next j1%
+                For j% = 0 To imp.NumCols - 1
+                    imp.CCodes(j%) = GetKey(IniFile, "CCodes", j% + 1, "")
+                    imp.Columns(j%) = GetKey(IniFile, "Columns", j% + 1, "")
+                    imp.Multipliers(j%) = GetKey(IniFile, "Multipliers", j% + 1, 1)
+                    imp.ConversionGroups(j%) = GetKey(IniFile, "ConversionGroups", j% + 1, "(None)")
+                    imp.Filters(j%) = GetKey(IniFile, "Filters", j% + 1, "")
+                Next j%
                 ' A tab is stored as the text "<TAB>"; SaveHeader does the reverse replacement.
                 Dim delimiter As String = GetKey(IniFile, "General", "Delimiter", ",")
                 imp.Delimiters = delimiter.Replace("<TAB>", vbTab)
@@ -675,12 +675,11 @@ Friend Class frmPreviewData
                 TreeviewForm = New frmTreeView(TreeList)
             End If
             With Me.dgvHeader
-                Dim pointOfVerticalChange As Point = .GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Location
+                Dim CellPos As Point = .GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Location
                 ' Moved down by the cell height so the picker opens just below the clicked cell.
-                pointOfVerticalChange.Offset(CInt(0), CInt(.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Height))
-                TreeviewForm.Location = .PointToScreen(pointOfVerticalChange)
-                Dim aResult = TreeviewForm.ShowDialog(Me)
-                If aResult = Windows.Forms.DialogResult.OK Then
+                CellPos.Offset(0, .GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Height)
+                TreeviewForm.Location = .PointToScreen(CellPos)
+                If TreeviewForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
                     .Item(e.ColumnIndex, e.RowIndex).Value = TreeviewForm.SelectedItem
                 End If
             End With
@@ -773,14 +772,14 @@ Friend Class frmPreviewData
         imp.Multiplier = Val(dgvDefaults.Item(0, 11).Value)
         imp.StationGroup = dgvDefaults.Item(0, 12).Value
         imp.PCodeGroup = dgvDefaults.Item(0, 13).Value
-        For j16% = 0 To dgvHeader.ColumnCount - 1
-            imp.Columns(j16%) = dgvHeader.Item(j16%, 0).Value
+        For j% = 0 To dgvHeader.ColumnCount - 1
+            imp.Columns(j%) = dgvHeader.Item(j%, 0).Value
             ' Empty mapping cells become "", "1", "(None)" and "" respectively.
-            imp.CCodes(j16%) = IIf(dgvHeader.Item(j16%, 1).Value Is Nothing, "", dgvHeader.Item(j16%, 1).Value)
-            imp.Multipliers(j16%) = IIf(dgvHeader.Item(j16%, 2).Value Is Nothing, "1", dgvHeader.Item(j16%, 2).Value)
-            imp.ConversionGroups(j16%) = IIf(dgvHeader.Item(j16%, 3).Value Is Nothing, "(None)", dgvHeader.Item(j16%, 3).Value)
-            imp.Filters(j16%) = IIf(dgvHeader.Item(j16%, 4).Value Is Nothing, "", dgvHeader.Item(j16%, 4).Value)
-        Next j16%
+            imp.CCodes(j%) = IIf(dgvHeader.Item(j%, 1).Value Is Nothing, "", dgvHeader.Item(j%, 1).Value)
+            imp.Multipliers(j%) = IIf(dgvHeader.Item(j%, 2).Value Is Nothing, "1", dgvHeader.Item(j%, 2).Value)
+            imp.ConversionGroups(j%) = IIf(dgvHeader.Item(j%, 3).Value Is Nothing, "(None)", dgvHeader.Item(j%, 3).Value)
+            imp.Filters(j%) = IIf(dgvHeader.Item(j%, 4).Value Is Nothing, "", dgvHeader.Item(j%, 4).Value)
+        Next j%
         imp = Nothing
     End Sub
     ''' <summary>
@@ -1167,10 +1166,10 @@ Friend Class frmPreviewData
     ''' <summary>
     ''' Both grids scroll together; the column widths are matched in PreviewData.
     ''' </summary>
-    Private Sub ssData_Scroll1(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles dgvData.Scroll
+    Private Sub dgvData_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles dgvData.Scroll
         dgvHeader.HorizontalScrollingOffset = dgvData.HorizontalScrollingOffset
     End Sub
-    Private Sub ssHeader_Scroll1(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles dgvHeader.Scroll
+    Private Sub dgvHeader_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles dgvHeader.Scroll
         Me.dgvData.HorizontalScrollingOffset = dgvHeader.HorizontalScrollingOffset
     End Sub
     Private Sub btnView_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnView.Click
