@@ -242,7 +242,7 @@ Friend Class frmDataEntry
     End Sub
 
 	Private Sub btnLoad_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnLoad.Click
-        Dim InStrRevCS As Short
+        Dim DotPos As Short
 
         With WRDBImport
 
@@ -251,9 +251,9 @@ Friend Class frmDataEntry
                 HeaderFile = WRDBImport.ImportFilename & ".hdr"
             Else
                 'UPGRADE_WARNING: Couldn't resolve default property of object WRDBImport.ImportFilename. Click for more: 'ms-help://MS.VSCC.3082/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                InStrRevCS = InStrRev(WRDBImport.ImportFilename, ".")
+                DotPos = InStrRev(WRDBImport.ImportFilename, ".")
                 'UPGRADE_WARNING: Couldn't resolve default property of object WRDBImport.ImportFilename. Click for more: 'ms-help://MS.VSCC.3082/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                HeaderFile = Strings.Left(WRDBImport.ImportFilename, InStrRevCS) & "hdr"
+                HeaderFile = Strings.Left(WRDBImport.ImportFilename, DotPos) & "hdr"
             End If
 
         End With
@@ -294,7 +294,7 @@ Friend Class frmDataEntry
     End Sub
 
     Private Sub btnSave_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles btnSave.Click
-        Dim InstrRevCS As Short
+        Dim DotPos As Short
 
         With WRDBImport
 
@@ -305,9 +305,9 @@ Friend Class frmDataEntry
                     HeaderFile = WRDBImport.ImportFilename & ".hdr"
                 Else
                     'UPGRADE_WARNING: Couldn't resolve default property of object WRDBImport.ImportFilename. Click for more: 'ms-help://MS.VSCC.3082/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    InstrRevCS = InStrRev(WRDBImport.ImportFilename, ".")
+                    DotPos = InStrRev(WRDBImport.ImportFilename, ".")
                     'UPGRADE_WARNING: Couldn't resolve default property of object WRDBImport.ImportFilename. Click for more: 'ms-help://MS.VSCC.3082/commoner/redir/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
-                    HeaderFile = Strings.Left(WRDBImport.ImportFilename, InstrRevCS) & "hdr"
+                    HeaderFile = Strings.Left(WRDBImport.ImportFilename, DotPos) & "hdr"
                 End If
             End If
 
@@ -402,7 +402,6 @@ Friend Class frmDataEntry
         'Display a column chooser
 
         Dim CellPos As Point
-        Dim dgv As DataGridView
 
         ' Column 0 gets a new chooser with increment choices each time and is disposed after use.
         ' Other columns share one chooser built from TreeList on first use.
@@ -415,17 +414,15 @@ Friend Class frmDataEntry
             TreeviewForm = New frmTreeView(TreeList)
         End If
 
-        dgv = dgvData
-
         'Get the coordinates of the cell
-        With dgv.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
+        With dgvData.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
             CellPos = .Location
         End With
 
         'Display the form immediately below the cell. Use the height of the cell rectangle because sometimes an edit box is up that's taller than the
         'cell.
-        CellPos.Offset(0, dgv.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Height)
-        TreeviewForm.Location = dgv.PointToScreen(CellPos)
+        CellPos.Offset(0, dgvData.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True).Height)
+        TreeviewForm.Location = dgvData.PointToScreen(CellPos)
 
         If TreeviewForm.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
             If e.ColumnIndex = 0 Then
@@ -443,10 +440,9 @@ Friend Class frmDataEntry
 
         'Unselect the cell, reselect the date column header. That column is always "Date_Time" unless 
         'the column has been ignored.
-        dgv.SelectionMode = DataGridViewSelectionMode.CellSelect
+        dgvData.SelectionMode = DataGridViewSelectionMode.CellSelect
         ' This selects the row 0 cell of the clicked column.
-        dgv(e.ColumnIndex, 0).Selected = True
-        dgv = Nothing
+        dgvData(e.ColumnIndex, 0).Selected = True
 
         If e.ColumnIndex = 0 Then
             TreeviewForm.Dispose()
@@ -455,14 +451,14 @@ Friend Class frmDataEntry
 
     End Sub
 
-    Private Sub frmPreviewData_FormClosed(eventSender As Object, eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmDataEntry_FormClosed(eventSender As Object, eventArgs As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' The shared column chooser may still exist after the last click, so it is disposed here.
         If TreeviewForm IsNot Nothing Then TreeviewForm.Dispose()
         ' This is saved under the same key that GetWindowPos reads on load.
         SaveWindowPos("WRDBImport", Me)
     End Sub
 
-    Private Sub frmPreviewData_Load(eventSender As Object, eventArgs As System.EventArgs) Handles Me.Load
+    Private Sub frmDataEntry_Load(eventSender As Object, eventArgs As System.EventArgs) Handles Me.Load
         'Supporting form, help file number is 18
         GetWindowPos("WRDBImport", Me)
         ReplaceTooltipAndHelpText(Me, Nothing, HelpProvider1)
