@@ -87,8 +87,8 @@ Partial Public Class clsWRDBImport
 
         Dim Station, PCode, CCode, RCode, ResultDate As String, Result As Double
         ' The record's own; each result's own columns, when it has them, go before these.
-        Dim RecordStation As String = arExportData(0, enumFields.dStation_ID), RecordPCode As String = arExportData(0, enumFields.dPCode)
-        Dim RecordCCode As String = arExportData(0, enumFields.dCCode), RecordRCode As String = arExportData(0, enumFields.dRCode)
+        Dim RecordStation As String = arExportData(enumTables.tDataTable, enumFields.dStation_ID), RecordPCode As String = arExportData(enumTables.tDataTable, enumFields.dPCode)
+        Dim RecordCCode As String = arExportData(enumTables.tDataTable, enumFields.dCCode), RecordRCode As String = arExportData(enumTables.tDataTable, enumFields.dRCode)
         For r As Integer = 0 To NumResults - 1
             With Results(r)
                 RCode = ""
@@ -121,11 +121,11 @@ Partial Public Class clsWRDBImport
                 If ImportSupport Then Continue For
 
                 RecordSet.WriteLine(String.Join(vbTab, New String() {Station, ResultDate, PCode,
-                    arExportData(0, enumFields.dLEW_Pct), arExportData(0, enumFields.dDepth_M), CCode,
-                    arExportData(0, enumFields.dSCode), arExportData(0, enumFields.dLCode), arExportData(0, enumFields.dQCode),
-                    arExportData(0, enumFields.dAgency), RCode, If(Result = Double.MinValue, "", Result.ToString(CultureInfo.InvariantCulture)),
-                    arExportData(0, enumFields.dValidated), Now.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture),
-                    arExportData(0, enumFields.dTrack_ID)}))
+                    arExportData(enumTables.tDataTable, enumFields.dLEW_Pct), arExportData(enumTables.tDataTable, enumFields.dDepth_M), CCode,
+                    arExportData(enumTables.tDataTable, enumFields.dSCode), arExportData(enumTables.tDataTable, enumFields.dLCode), arExportData(enumTables.tDataTable, enumFields.dQCode),
+                    arExportData(enumTables.tDataTable, enumFields.dAgency), RCode, If(Result = Double.MinValue, "", Result.ToString(CultureInfo.InvariantCulture)),
+                    arExportData(enumTables.tDataTable, enumFields.dValidated), Now.ToString("MM/dd/yyyy HH:mm", CultureInfo.InvariantCulture),
+                    arExportData(enumTables.tDataTable, enumFields.dTrack_ID)}))
                 mvarNumRecordsImported += 1
             End With
         Next
@@ -137,12 +137,12 @@ Partial Public Class clsWRDBImport
             Dim Key As String = arExportData(t, 1)
             If Key = "" Then
                 Select Case t
-                    Case enumTables.tStationTable : Key = arExportData(0, enumFields.dStation_ID)
-                    Case enumTables.tPCodeTable : Key = arExportData(0, enumFields.dPCode)
-                    Case enumTables.tCCodeTable : Key = arExportData(0, enumFields.dCCode)
-                    Case enumTables.tRCodeTable : Key = arExportData(0, enumFields.dRCode)
-                    Case enumTables.tQCodeTable : Key = arExportData(0, enumFields.dQCode)
-                    Case enumTables.tAgencyTable : Key = arExportData(0, enumFields.dAgency)
+                    Case enumTables.tStationTable : Key = arExportData(enumTables.tDataTable, enumFields.dStation_ID)
+                    Case enumTables.tPCodeTable : Key = arExportData(enumTables.tDataTable, enumFields.dPCode)
+                    Case enumTables.tCCodeTable : Key = arExportData(enumTables.tDataTable, enumFields.dCCode)
+                    Case enumTables.tRCodeTable : Key = arExportData(enumTables.tDataTable, enumFields.dRCode)
+                    Case enumTables.tQCodeTable : Key = arExportData(enumTables.tDataTable, enumFields.dQCode)
+                    Case enumTables.tAgencyTable : Key = arExportData(enumTables.tDataTable, enumFields.dAgency)
                     Case enumTables.tStationGroupTable : Key = mvarStationGrp
                     Case enumTables.tPCodeGroupTable : Key = mvarPCodeGrp
                 End Select
@@ -172,7 +172,7 @@ Partial Public Class clsWRDBImport
         Dim Fields() As enumFields = {enumFields.dStation_ID, enumFields.dPCode, enumFields.dCCode, enumFields.dRCode, enumFields.dQCode, enumFields.dAgency}
         Dim Tables() As enumTables = {enumTables.tStationTable, enumTables.tPCodeTable, enumTables.tCCodeTable, enumTables.tRCodeTable, enumTables.tQCodeTable, enumTables.tAgencyTable}
         For i As Integer = 0 To Fields.Length - 1
-            Dim Value As String = arExportData(0, Fields(i)).ToUpper
+            Dim Value As String = arExportData(enumTables.tDataTable, Fields(i)).ToUpper
             If Value <> "" AndAlso Not FieldListContains(Tables(i), Value) Then
                 PrintWarning(NumWarnings, "Record {0}: {1} '{2}' is not in the {3} support table.", RecNum, Split(mvarDataFieldList, ";")(Fields(i) - 1), Value, TableName(Tables(i) - 1))
                 CheckSupportTable(Tables(i), Value)
@@ -186,7 +186,7 @@ Partial Public Class clsWRDBImport
     ''' after the record before. False when no date can be read.
     ''' </summary>
     Private Function RecordDate(ByVal DateParts() As String, ByRef y As Integer, ByRef m As Integer, ByRef d As Integer, ByRef Minutes As Double) As Boolean
-        Dim ThisDate As Date, DateText As String = arExportData(0, enumFields.dDate_Time)
+        Dim ThisDate As Date, DateText As String = arExportData(enumTables.tDataTable, enumFields.dDate_Time)
         ' A time column, else the default time; Nothing when neither is given.
         Dim TimeText As String = If(If(DateParts(enumFields.tTime_DST), DateParts(enumFields.tTime)), If(mvarTime = "", Nothing, mvarTime))
         If DateText = "" Then DateText = DateParts(enumFields.tDate_Time_Comb)
